@@ -23,8 +23,8 @@ Public Class frmCDAufZu
         Dim d As System.IO.DriveInfo
         Dim di As System.IO.DriveInfo()
         Dim nr As Integer
-        Me.Top = GetSetting(Me.Name, "Options", "FormTop", CStr(100))
-        Me.Left = GetSetting(Me.Name, "Options", "FormLeft", CStr(100))
+        Me.Top = GetSetting(Me.Name, "Options", "FormTop", "100")
+        Me.Left = GetSetting(Me.Name, "Options", "FormLeft", "100")
 
         di = System.IO.DriveInfo.GetDrives()
         For nr = 0 To di.Length - 1
@@ -39,7 +39,7 @@ Public Class frmCDAufZu
             End If
         Next
 
-        Dim savedIndex As Integer = CInt(GetSetting("CDAufZu", "Options", "CD-Nr", CStr(0)))
+        Dim savedIndex As Integer = CInt(GetSetting("CDAufZu", "Options", "CD-Nr", "0"))
         ' A saved index past the current list, e.g. after a drive was removed, is ignored.
         If savedIndex < lstCD.Items.Count Then
             lstCD.SelectedIndex = savedIndex
